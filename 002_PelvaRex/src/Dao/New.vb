@@ -1,0 +1,10 @@
+Imports PelvaRex.Dao
+Namespace Dao
+
+
+Namespace Xml
+
+
+End Namespace
+
+End Namespace

@@ -1,0 +1,6 @@
+Imports System.Data.SqlClient
+
+Namespace Dao
+
+
+End Namespace
