@@ -3,6 +3,8 @@ Imports VocaSubConf.CalsaLix
 
 Public Class SetConfig
 
+    Private _Conf As Xsd.VocaSub
+
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ' Save comes first, so a failed save ends the process before "true" is written to the flag
         ' file.

@@ -1328,7 +1328,7 @@ Namespace StringTemplate
         Private Function EditCsvLoopIfExist(ByVal pTemplateLines As String, ByVal pCsvLoopStartTag As String,
              ByVal pCsvLoopEndTag As String, ByVal pAddOnChar As String) As String
 
-            Dim mystr As New StringCus
+            Dim mystr As New MyString
             Dim stra() As String = mystr.GetStringArray(pTemplateLines)
             Dim NewLines As String = ""
             Dim BuildStr As String
@@ -1414,7 +1414,7 @@ Namespace StringTemplate
             '------------------------------------------------------------------
 
 
-            Dim mystr As New StringCus
+            Dim mystr As New MyString
 
 
             If TemplateLines.IndexOf("\\csvend\\") > -1 Then
