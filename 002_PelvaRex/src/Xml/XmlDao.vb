@@ -365,9 +365,9 @@ Public Class XmlDao
                 Dim mXmlElement As System.Xml.XmlElement
                 mXmlElement = mIenum.Current
                 If pstrAttributesName02 = "" Then
-                    ' Every record must carry pstrAttributesName01, otherwise Item returns Nothing
+                    ' Every record must carry pstrAttributesName01, otherwise ItemOf returns Nothing
                     ' and InnerText throws.
-                    If mXmlElement.Attributes.Item(pstrAttributesName01).InnerText = pRecordID Then
+                    If mXmlElement.Attributes.ItemOf(pstrAttributesName01).InnerText = pRecordID Then
                         Element_Record = mXmlElement
                         mintNewEdit = eNewEdit.eEdi
                         Exit While
@@ -375,11 +375,11 @@ Public Class XmlDao
                 ElseIf pstrAttributesName02 <> "" Then
                     ' Records without the second attribute are skipped, but those that have it
                     ' must also carry the first.
-                    If Not (mXmlElement.Attributes.Item(pstrAttributesName02) Is Nothing) Then
+                    If Not (mXmlElement.Attributes.ItemOf(pstrAttributesName02) Is Nothing) Then
                         ' And evaluates both sides, so both attributes are read even when the
                         ' first differs.
-                        If mXmlElement.Attributes.Item(pstrAttributesName01).InnerText = pRecordID And _
-                           mXmlElement.Attributes.Item(pstrAttributesName02).InnerText = pAttributeValue02 Then
+                        If mXmlElement.Attributes.ItemOf(pstrAttributesName01).InnerText = pRecordID And _
+                           mXmlElement.Attributes.ItemOf(pstrAttributesName02).InnerText = pAttributeValue02 Then
 
                             Element_Record = mXmlElement
                             mintNewEdit = eNewEdit.eEdi
@@ -437,10 +437,10 @@ Public Class XmlDao
         Get
             ' A missing attribute reads as an empty string. A cleared current record, after EOF or
             ' a failed search, throws here.
-            If Element_Record.Attributes.Item(pAttributeName) Is Nothing Then
+            If Element_Record.Attributes.ItemOf(pAttributeName) Is Nothing Then
                 Return ""
             Else
-                Return Element_Record.Attributes.Item(pAttributeName).InnerText
+                Return Element_Record.Attributes.ItemOf(pAttributeName).InnerText
             End If
         End Get
     End Property

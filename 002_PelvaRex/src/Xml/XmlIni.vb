@@ -45,9 +45,9 @@ Public Class XmlIni
 
         While mIenum.MoveNext
             mIniElement = mIenum.Current
-            ' Every section must contain pFindKey. The first section whose value matches supplies
-            ' pGetKey from that same section.
-            If mIniElement.Item(pFindKey).InnerText = pFindVal Then
+            ' Whitespace kept between sections is skipped. Every section must contain pFindKey.
+            ' The first section whose value matches supplies pGetKey from that same section.
+            If TypeOf mIniElement Is System.Xml.XmlElement AndAlso mIniElement.Item(pFindKey).InnerText = pFindVal Then
                 Return mIniElement.Item(pGetKey).InnerText
             End If
         End While
