@@ -178,6 +178,8 @@ Namespace Web
 
         Public Sub Close()
             runServer = False
+            ' The abort skips the listener.Close after the loop, so the port is closed here.
+            listener.Close()
             t.Abort()
         End Sub
 
