@@ -31,7 +31,7 @@ Public Class MyString
         Dim e As Integer = pText.LastIndexOf(pEndTag)
         If e = -1 Then Return ""
         Dim s As Integer = pText.Substring(0, e).LastIndexOf(pStartTag)
-        If s = -1 OrElse s + pStartTag.Length > e Then Return ""
+        If s = -1 Then Return ""
         Return GetWord(pText, s, e, pStartTag, pEndTag, pWithTags)
     End Function
 
