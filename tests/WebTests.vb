@@ -47,11 +47,25 @@ Public Class WebTests
     End Sub
 
     <Fact>
-    Public Sub GetHtmlSource_returns_the_page_with_CRLF_line_endings()
+    Public Sub GetHtmlSource_and_dialog_uploads_three_in_a_row_each_succeed()
         _Server.Files("page") = Text.Encoding.UTF8.GetBytes("<p>" & vbLf & "x</p>")
         Dim http As New Http
-        Assert.Equal("<p>" & vbCrLf & "x</p>" & vbCrLf, http.GetHtmlSource(_Server.Url & "page"))
-        Assert.False(http.IsError)
+        ' A connection left open holds one of the two a server gets, and the third call then
+        ' waits out the 100 s request timeout: bound the whole run well below that.
+        Dim run As Threading.Tasks.Task = Threading.Tasks.Task.Run(
+            Sub()
+                For i As Integer = 1 To 3
+                    Assert.Equal("<p>" & vbCrLf & "x</p>" & vbCrLf, http.GetHtmlSource(_Server.Url & "page"))
+                    Assert.False(http.IsError)
+                Next
+                For i As Integer = 1 To 3
+                    File.WriteAllText(Path.Combine(_Dir, "new" & i & ".txt"), "file " & i)
+                    http.HttpFileUpLoad(_Server.Url, New OpenFileDialog With {.FileName = Path.Combine(_Dir, "new" & i & ".txt")})
+                    Assert.False(http.IsError)
+                    Assert.Equal("file " & i, Text.Encoding.UTF8.GetString(_Server.Files("new" & i & ".txt")))
+                Next
+            End Sub)
+        Assert.True(run.Wait(TimeSpan.FromSeconds(20)), "a call hung")
     End Sub
 
     <Fact>

@@ -65,7 +65,8 @@ Namespace Web
                 Me.IsError = True
                 Dim aMyEx As New ExceptionCus.MyException("", ex)
             Finally
-                sr = Nothing
+                ' Closing the reader closes the response and frees its connection.
+                If sr IsNot Nothing Then sr.Close()
                 wrq = Nothing
             End Try
             Return Nothing
@@ -132,6 +133,8 @@ Namespace Web
                 writer = req.GetRequestStream()
                 writer.Write(bArry, 0, bArry.Length)
                 writer.Close()
+                ' Fetch and close the reply, so the connection is freed for the next request.
+                req.GetResponse().Close()
 
             Catch ex As ExceptionCus.MyException
                 ' The duplicate-name throw above lands here. IsError is set and the method returns
