@@ -64,6 +64,8 @@ Public Class VocaSubConfTests
         Assert.Equal(CSByte(-100), conf.SetVal.DYN_CHG_FIRST_VAL)
         Assert.Equal(CByte(12), conf.SetVal.PBS_VAL)
         Assert.Equal("true", File.ReadAllText("VocaSubConf.tmp"))
+        ' A save that fails reaches WrtConfig, which reports it and ends the program.
+        Assert.ThrowsAny(Of Exception)(Sub() _Form.Serialize(conf, Path.Combine(_Dir, "none", "VocaSub.conf")))
     End Sub
 
     <Fact>

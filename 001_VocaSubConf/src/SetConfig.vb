@@ -149,7 +149,8 @@ Public Class SetConfig
             xs.Serialize(sw, pObj)
             sw.Close()
         Catch ex As Exception
-
+            ' WrtConfig reports the failure and ends without writing the OK flag.
+            Throw
         End Try
         xs = Nothing
     End Sub
