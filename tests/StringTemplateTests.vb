@@ -76,6 +76,13 @@ Public Class StringTemplateTests
         Assert.Equal("[p]" & vbCrLf & "[q]" & vbCrLf, Fill(Loop_("a", "[$a$]"), "a", New String() {"p", "q"}))
         Assert.Equal("0 Ann Tests.Person" & vbCrLf & "1 Bob Tests.Person" & vbCrLf,
                      Fill(Loop_("b", "$b.%RowIndex%$ $b.Name$ $b.ToString$"), "b", New People))
+        ' Empty sources leave no lines.
+        Assert.Equal("a" & vbCrLf & "b", Fill("a" & vbCrLf & Loop_("t", "$t.n$") & "b", "t", Table().Clone()))
+        Assert.Equal("a" & vbCrLf & "b", Fill("a" & vbCrLf & Loop_("a", "$a$") & "b", "a", New String() {}))
+        ' An end tag on the last line, with no line break after it.
+        Dim lastLine As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Run(Function() Fill(Loop_("t", "$t.n$").TrimEnd(), "t", Table()))
+        Assert.True(lastLine.Wait(TimeSpan.FromSeconds(10)), "a call hung")
+        Assert.Equal("A" & vbCrLf & "B" & vbCrLf & "C" & vbCrLf, lastLine.Result)
     End Sub
 
     <Fact>
@@ -105,6 +112,12 @@ Public Class StringTemplateTests
         st.SetAttribute("x", "1")
         Assert.True(st.IsError)
         Assert.Equal("", st.ToString)
+
+        Dim csv As New StringTemplate
+        csv.TemplateLines = "<$t:csv>$t.n$" & vbCrLf & "</$t:csv>"
+        csv.TemlObjName = {"t"}
+        csv.SetAttribute("t", Table())
+        Assert.True(csv.IsError)
 
         Dim filled As String = Fill("a $x$ $z$", "x", "1")
         Assert.StartsWith("■", filled)

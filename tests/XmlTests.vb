@@ -1,6 +1,17 @@
 Imports PelvaRex.Dao
 Imports PelvaRex.Xml
 
+''' <summary>
+''' A row class with a String property left Nothing.
+''' </summary>
+Public Class Memo
+    Public Property Text As String
+End Class
+
+Public Class MemoList
+    Inherits List(Of Memo)
+End Class
+
 Public Class XmlTests
     Implements IDisposable
 
@@ -9,6 +20,14 @@ Public Class XmlTests
     Public Sub Dispose() Implements IDisposable.Dispose
         File.Delete(_Path)
     End Sub
+
+    Private Class Loaded
+        Inherits XmlBase
+
+        Public Sub New(ByVal path As String)
+            MyBase.New(path)
+        End Sub
+    End Class
 
     Private Function Open(ByVal table As String) As XmlDao
         Dim dao As New XmlDao
@@ -21,6 +40,8 @@ Public Class XmlTests
     <Fact>
     Public Sub XmlDao_stores_records_that_a_new_instance_reads_back()
         Dim dao As XmlDao = Open("Item")
+        dao.AddOrEdit("", "")
+        dao.Fields("Name") = "none"
         dao.AddOrEdit("1")
         dao.Fields("Name") = "Ann"
         dao.Fields("Tel", "type", "home") = "111"
@@ -38,8 +59,8 @@ Public Class XmlTests
             seen.Add(reader.Record_Attributes("RID") & ":" & reader.Fields("Name"))
         End While
         Assert.True(reader.EOF)
-        ' The edited record moves to the end of the table.
-        Assert.Equal({"2:Bob", "1:Ann2"}, seen)
+        ' The edited record keeps its place.
+        Assert.Equal({":none", "1:Ann2", "2:Bob"}, seen)
     End Sub
 
     <Fact>
@@ -62,8 +83,10 @@ Public Class XmlTests
         Assert.Equal("", reader.Record_Attributes("none"))
         Assert.Equal("222", reader.Fields("Tel", "type", "work"))
         Assert.Equal(New Object() {"111", "222"}, reader.GetFieldsArray("Tel"))
-        Assert.Equal({"Items", Nothing}, reader.GetTableNames())
-        Assert.Equal({"Tel", "Tel", Nothing}, reader.GetTableColumnsName())
+        Assert.Equal({"Items"}, reader.GetTableNames())
+        Assert.Equal({"Tel", "Tel"}, reader.GetTableColumnsName())
+        reader.FindRecord("2")
+        Assert.Null(reader.GetFieldsArray("Tel"))
     End Sub
 
     <Fact>
@@ -85,6 +108,7 @@ Public Class XmlTests
         Dim ini As New XmlIni
         ini.XmlPath = _Path
         Assert.Equal("", ini.ReadXml("A", "id"))
+        Assert.Equal("", ini.FindVal("id", "1", "name"))
         ini.WrtXml("Root", "A", "id", "1")
         ini.WrtXml("Root", "A", "name", "a")
         ini.WrtXml("Root", "B", "id", "2")
@@ -96,6 +120,12 @@ Public Class XmlTests
         Assert.Equal("bb", reader.ReadXml("B", "name"))
         Assert.Equal("a", reader.FindVal("id", "1", "name"))
         Assert.Equal("", reader.FindVal("id", "9", "name"))
+    End Sub
+
+    <Fact>
+    Public Sub XmlBase_loads_the_path_given_to_its_constructor_keeping_whitespace()
+        File.WriteAllText(_Path, "<a>" & vbLf & "  <b/>" & vbLf & "</a>")
+        Assert.IsType(Of System.Xml.XmlWhitespace)(New Loaded(_Path).mDoc.DocumentElement.FirstChild)
     End Sub
 
     <Fact>
@@ -128,20 +158,35 @@ Public Class XmlTests
         Assert.Equal(GetType(Boolean), dt.Columns("Done").DataType)
         Assert.Equal("b", dt.Rows(1)("Name"))
 
+        Dim bad As New DataTable
+        bad.Columns.Add("Id")
+        bad.Rows.Add("x")
+        conv.WrtXml(bad)
+        Assert.True(conv.IsError)
+
         dt.Rows(1)("Name") = "bee"
         dt.Rows.Add(3, "c", True)
+        ' Empty cells save as 0 and False.
+        dt.Rows.Add(Nothing, "d", Nothing)
         conv.WrtXml(dt)
+        Assert.False(conv.IsError)
         Dim back As DataTable = Converter(GetType(ItemList).FullName).CreateDataTable(False)
-        Assert.Equal(3, back.Rows.Count)
+        Assert.Equal(4, back.Rows.Count)
         Assert.Equal("bee", back.Rows(1)("Name"))
         Assert.Equal(True, back.Rows(2)("Done"))
+        Assert.Equal(0, back.Rows(3)("Id"))
     End Sub
 
     <Fact>
-    Public Sub CreateDataTable_gives_columns_only_for_a_new_document_and_IsError_for_an_unknown_type()
+    Public Sub CreateDataTable_gives_columns_only_for_a_new_document_DBNull_for_Nothing_and_IsError_for_an_unknown_type()
         Dim dt As DataTable = Converter(GetType(ItemList).FullName).CreateDataTable(True)
         Assert.Equal(3, dt.Columns.Count)
         Assert.Equal(0, dt.Rows.Count)
         Assert.True(Converter("No.Such.List").IsError)
+
+        Call New PelvaRex.Serial.Serialize().Serialize(New MemoList From {New Memo}, _Path, Nothing)
+        Dim conv As New CreateDataTableFromCollectionClassXml(GetType(Memo).Assembly.Location, GetType(MemoList).FullName, GetType(Memo).FullName, _Path)
+        Assert.True(IsDBNull(conv.CreateDataTable(False).Rows(0)("Text")))
+        Assert.False(conv.IsError)
     End Sub
 End Class

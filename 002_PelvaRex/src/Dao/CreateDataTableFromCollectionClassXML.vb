@@ -176,7 +176,8 @@ Namespace Dao
 
                                 row.Item(info.Name) = val
 
-                            Else
+                            ElseIf Not val Is Nothing Then
+                                ' A property holding Nothing leaves the cell DBNull.
                                 row.Item(info.Name) = val.ToString
                             End If
 
@@ -215,6 +216,7 @@ Namespace Dao
         Public Sub WrtXml(ByVal datatable As DataTable)
             With datatable
                 Try
+                    Me.IsError = False
                     Dim CollectionClass As Object = _CollectionClass
 
                     'コレクションをクリアー
@@ -251,8 +253,13 @@ Namespace Dao
 
                             ' Cell text is parsed by the converter for that runtime type. For
                             ' example, "12" becomes 12 for an Integer property, so each cell must
-                            ' be valid text for its type.
-                            val = System.ComponentModel.TypeDescriptor.GetConverter(typ).ConvertFrom(val.ToString)
+                            ' be valid text for its type. An empty or DBNull cell gives a value type
+                            ' its default, such as 0 or False.
+                            If val.ToString = "" AndAlso typ.GetType.IsValueType Then
+                                val = Activator.CreateInstance(typ.GetType)
+                            Else
+                                val = System.ComponentModel.TypeDescriptor.GetConverter(typ).ConvertFrom(val.ToString)
+                            End If
 
                             RowObject.GetType.InvokeMember( _
                                     dataCol.ColumnName, _
@@ -279,6 +286,7 @@ Namespace Dao
                     _CollectionClass = CollectionClass
 
                 Catch ex As Exception
+                    Me.IsError = True
 
                     ' The constructor's inputs are attached to the exception so the report shows
                     ' which assembly, types and file were involved.

@@ -136,6 +136,7 @@ Namespace StringTemplate
                                 'テンプレート行チェック
                                 '--------------------------------------
                                 If Not ChkTemplateLines() Then
+                                    IsError = True
                                     Exit Sub
                                 End If
                             Case eFuncType.CsvLoop
@@ -187,8 +188,7 @@ Namespace StringTemplate
                                     ' '\\csvend\\' (two literal backslashes on each side) after
                                     ' the end tag on lines that also hold '$if', and the marker
                                     ' stays behind the placeholder for SetAttribute_AfterChange.
-                                    ' If a csv start tag has no end tag on its line, it returns an
-                                    ' empty string, which then replaces the template.
+                                    ' A csv start tag with no end tag on its line sets IsError.
                                     TemplateLines = EditCsvLoopIfExist(TemplateLines, _LooStart, _LoopEnd, "\\csvend\\")
                                     _LoopTagInnerText = MyStr.GetWord_LeftFind(TemplateLines, _LooStart, _LoopEnd)
                                     LeftFindString = _LoopTagInnerText
@@ -231,7 +231,9 @@ Namespace StringTemplate
                             End If
 
                             'Ienumerable インターフェースを実装しているユーザークラスの場合
-                            If LoopVal = "" Then
+                            ' DataTable, DataView and arrays are done above even when they give no
+                            ' text, and an error recorded above stays.
+                            If LoopVal = "" And Not IsError And Not (TypeOf ReceiveObj Is DataTable Or TypeOf ReceiveObj Is DataView Or TypeOf ReceiveObj Is System.Array) Then
                                 LoopVal = SetAttribute_UserClassEnumerator(FuncType, ReceiveObjName, ReceiveObj)
                             End If
 
@@ -660,10 +662,8 @@ Namespace StringTemplate
                     '-------------------------------------
                     Dim f2 As System.Reflection.MethodInfo
 
-                    ' Every public method without parameters is invoked on every item, whether or
-                    ' not its token appears in the block. This includes inherited ones such as
-                    ' ToString and GetHashCode and the property getters, so a method with side
-                    ' effects runs once per item.
+                    ' A public method without parameters is invoked only when its token appears
+                    ' in the block, such as '$name.ToString$'.
                     Dim ef2 As IEnumerator = obj.GetType().GetMethods().GetEnumerator
 
                     While ef2.MoveNext
@@ -672,7 +672,7 @@ Namespace StringTemplate
 
                         '引数なしメソッドの場合
                         Dim parameters() As ParameterInfo = f2.GetParameters()
-                        If parameters.Length = 0 Then
+                        If parameters.Length = 0 AndAlso RepLaceLines.IndexOf("$" & pReceiveObjName & "." & f2.Name & "$") > -1 Then
                             Dim val As Object
                             val = obj.GetType().InvokeMember _
                                 (f2.Name, BindingFlags.InvokeMethod, Nothing, _
@@ -871,6 +871,8 @@ Namespace StringTemplate
                 Dim strval As Object
                 While ef.MoveNext
                     f = ef.Current
+                    ' Indexed properties such as Item would need arguments and are left out.
+                    If f.GetIndexParameters().Length > 0 Then Continue While
                     strval = ""
                     strval = reftype.InvokeMember _
                         (f.Name, BindingFlags.GetProperty, Nothing, pReceiveObj, Nothing)
@@ -971,8 +973,9 @@ Namespace StringTemplate
                     End If
 
                     ' Lines are rejoined with CRLF and no break follows the last one, so the
-                    ' template keeps its own ending.
-                    If i <> stra.Length - 1 Then
+                    ' template keeps its own ending, except that an end tag on the last line gets
+                    ' the CRLF that the block search needs.
+                    If i <> stra.Length - 1 Or buf = _LoopEnd Then
                         NewLines &= buf & vbCrLf
                     Else
                         NewLines &= buf
@@ -1366,6 +1369,8 @@ Namespace StringTemplate
                 Return NewLines
 
             Catch ex As MyException
+                ' The tag rule above reaches SetAttribute, which sets IsError.
+                Throw
             Catch ex As Exception
                 Dim MyEx As New MyException(, ex)
                 MyEx = Nothing
@@ -1373,7 +1378,7 @@ Namespace StringTemplate
             End Try
 
             mystr = Nothing
-            ' Any failure, including the tag rule above, returns an empty string.
+            ' Any other failure returns an empty string.
             Return ""
 
         End Function

@@ -81,7 +81,8 @@ Namespace Web
 
                 ' 必須 TargetファイルパスとFile指定
                 Dim target As String = pTargetUrl & pLocalFilePath.Substring(pLocalFilePath.LastIndexOf("\") + 1)
-                Dim sendData As Byte() = client.UploadFile(target, "PUT", pLocalFilePath)
+                ' UploadData sends the file's bytes as they are, with no multipart envelope.
+                Dim sendData As Byte() = client.UploadData(target, "PUT", File.ReadAllBytes(pLocalFilePath))
 
             Catch ex As Exception
                 Me.IsError = True
@@ -150,7 +151,8 @@ Namespace Web
         ''' <summary>
         ''' An HTTP error status such as 404 still returns its response, so callers can read
         ''' StatusCode. Network failures return Nothing with IsError set. A successful response is
-        ''' closed in Finally before the caller gets it, so use only properties such as StatusCode.
+        ''' closed in Finally before the caller gets it, and an error response's stream is closed,
+        ''' so use only properties such as StatusCode.
         ''' </summary>
         Function GetWebResponse(ByVal pUrl As String) As HttpWebResponse
             ' Web サーバ上の html ファイルを取得する HttpWebRquest の作成
@@ -166,6 +168,8 @@ Namespace Web
                 ' ex.Response holds that reply.
                 If ex.Status = WebExceptionStatus.ProtocolError Then
                     Dim hw As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
+                    ' Closing its stream frees the connection and keeps StatusCode readable.
+                    hw.GetResponseStream().Close()
                     Return hw
                 Else
                     Me.IsError = True
@@ -216,6 +220,8 @@ Namespace Web
                 responseStream.Close()
 
             Catch ex As Exception
+                If fs IsNot Nothing Then fs.Close()
+                If responseStream IsNot Nothing Then responseStream.Close()
                 ' The URL and the local path are attached to ex.Data before wrapping, so the
                 ' recorded error names the transfer.
                 ex.Data.Add("pTargetFileUrl", pTargetFileUrl)
@@ -259,6 +265,8 @@ Namespace Web
                 responseStream.Close()
 
             Catch ex As Exception
+                If fs IsNot Nothing Then fs.Close()
+                If responseStream IsNot Nothing Then responseStream.Close()
                 Me.IsError = True
                 Dim aMyEx As New ExceptionCus.MyException(, ex)
             End Try
@@ -272,6 +280,7 @@ Namespace Web
         ''' Object: the body on success, Nothing on failure.
         ''' </summary>
         Function SendPostMsg(ByVal pUrl As String, ByVal pPostMsg As String)
+            Dim resp As WebResponse = Nothing
             Try
                 Me.IsError = False
                 ' POST するデータ
@@ -304,7 +313,7 @@ Namespace Web
                 reqStream.Close()
 
                 ' レスポンスの取得
-                Dim resp As WebResponse = req.GetResponse()
+                resp = req.GetResponse()
 
                 ' レスポンスの処理
                 ' レスポンスのストリームを取得する
@@ -322,7 +331,8 @@ Namespace Web
                 Me.IsError = True
                 Dim aMyEx As New ExceptionCus.MyException(, ex)
             Finally
-
+                ' Closing the response also closes its stream when reading it failed.
+                If resp IsNot Nothing Then resp.Close()
             End Try
             Return Nothing
         End Function

@@ -112,13 +112,15 @@ Namespace Web
             ' Send is synchronous and its exceptions are not caught here, so they reach the
             ' caller.
             mSc.Send(mm)
+            mm.Dispose()
         End Sub
         ''' <summary>
         ''' SMTPClientオブジェクトのClose処理
         ''' </summary>
         ''' <remarks></remarks>
         Public Sub Close()
-            ' Only the reference is dropped, so Connect must be called again before sending.
+            ' The client is disposed and dropped, so Connect must be called again before sending.
+            If Me.mSc IsNot Nothing Then Me.mSc.Dispose()
             Me.mSc = Nothing
         End Sub
 

@@ -18,11 +18,12 @@ Namespace Xml
 
 #Region "入出力処理"
         Sub New(Optional ByVal pstrXmlPath As String = "", Optional ByVal pPreserveWhitespace As Boolean = True)
+            ' Set first, so the XmlPath load below keeps or drops whitespace as asked.
+            Me.PreserveWhitespace = pPreserveWhitespace
             ' XmlPathの設定
             If pstrXmlPath <> "" Then
                 Me.XmlPath = pstrXmlPath
             End If
-            Me.PreserveWhitespace = pPreserveWhitespace
 
         End Sub
 
@@ -95,6 +96,8 @@ Namespace Xml
                 strline = strline.Replace("_-_", ":")
                 strline = strline.Replace("_Pulas_", "+")
                 strline = strline.Replace("_z_", "`")
+                strline = strline.Replace("_zz_", "[")
+                strline = strline.Replace("_zzz_", "]")
                 Return strline
 
             End If

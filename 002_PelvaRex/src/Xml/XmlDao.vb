@@ -189,6 +189,7 @@ Public Class XmlDao
     ''' <remarks>最初に見つけたレコードのカラム名を参照する</remarks>
     Public Function GetTableColumnsName() As Array
         Dim index As Integer = 0
+        mstrTableColumnsName = Nothing
         ' Column names come from the first record only.
         With mDoc(mstrRootName)(mstrTableName).GetEnumerator
             If .MoveNext Then
@@ -198,17 +199,16 @@ Public Class XmlDao
                     While .MoveNext
                         ' Every child of that record must be an element, or this cast fails.
                         myColmn = .Current
-                        ' Sizing to index + 1 leaves one empty slot at the end. Three columns give
-                        ' a four-slot array whose last entry is Nothing.
-                        ReDim Preserve mstrTableColumnsName(index + 1)
+                        ' The array is sized exactly to the columns: three columns give three
+                        ' slots.
+                        ReDim Preserve mstrTableColumnsName(index)
                         mstrTableColumnsName(index) = myColmn.Name
                         index += 1
                     End While
                 End With
             End If
         End With
-        ' The array is a field, so an empty table or record returns the previous call's result, or
-        ' Nothing.
+        ' An empty table or record returns Nothing.
         Return mstrTableColumnsName
     End Function
 
@@ -219,6 +219,7 @@ Public Class XmlDao
     ''' <remarks>OPEN TABLE実行後に利用可</remarks>
     Public Function GetTableNames() As Array
         Dim index As Integer = 0
+        mstrTablesName = Nothing
         With mDoc(mstrRootName).GetEnumerator
             Dim myTables As System.Xml.XmlElement
             While .MoveNext
@@ -226,8 +227,8 @@ Public Class XmlDao
                 myTables = .Current
                 If myTables Is Nothing = False Then
                     If myTables.Name <> "" Then
-                        ' This leaves one trailing empty slot too: two tables give three slots.
-                        ReDim Preserve mstrTablesName(index + 1)
+                        ' Sized exactly too: two tables give two slots.
+                        ReDim Preserve mstrTablesName(index)
                         mstrTablesName(index) = myTables.Name
                         index += 1
                     End If
@@ -365,20 +366,18 @@ Public Class XmlDao
                 Dim mXmlElement As System.Xml.XmlElement
                 mXmlElement = mIenum.Current
                 If pstrAttributesName02 = "" Then
-                    ' Every record must carry pstrAttributesName01, otherwise ItemOf returns Nothing
-                    ' and InnerText throws.
-                    If mXmlElement.Attributes.ItemOf(pstrAttributesName01).InnerText = pRecordID Then
+                    ' A record without pstrAttributesName01 reads it as an empty string.
+                    If mXmlElement.GetAttribute(pstrAttributesName01) = pRecordID Then
                         Element_Record = mXmlElement
                         mintNewEdit = eNewEdit.eEdi
                         Exit While
                     End If
                 ElseIf pstrAttributesName02 <> "" Then
-                    ' Records without the second attribute are skipped, but those that have it
-                    ' must also carry the first.
+                    ' Records without the second attribute are skipped.
                     If Not (mXmlElement.Attributes.ItemOf(pstrAttributesName02) Is Nothing) Then
                         ' And evaluates both sides, so both attributes are read even when the
                         ' first differs.
-                        If mXmlElement.Attributes.ItemOf(pstrAttributesName01).InnerText = pRecordID And _
+                        If mXmlElement.GetAttribute(pstrAttributesName01) = pRecordID And _
                            mXmlElement.Attributes.ItemOf(pstrAttributesName02).InnerText = pAttributeValue02 Then
 
                             Element_Record = mXmlElement
@@ -411,9 +410,9 @@ Public Class XmlDao
             End If
         End If
 
-        ' This also runs for a found record. AppendChild first removes a node already in the tree,
-        ' so an edited record moves to the end of the table set through TableName.
-        Element_Talbe.AppendChild(Element_Record)
+        ' Only a new record is appended to the table set through TableName; an edited one keeps
+        ' its place.
+        If mintNewEdit = eNewEdit.eNew Then Element_Talbe.AppendChild(Element_Record)
     End Sub
 
 #End Region
@@ -455,6 +454,7 @@ Public Class XmlDao
     Public Property GetFieldsArray(ByVal pFieldName As String) As Object
         Get
             Dim index As Integer = 0
+            mGetFieldsArray = Nothing
             Try
                 With Element_Record.GetEnumerator
                     Dim XmlElement As System.Xml.XmlElement
@@ -473,8 +473,7 @@ Public Class XmlDao
             Catch ex As Exception
                 Dim eMy As New ExceptionCus.MyException(Nothing, ex)
             End Try
-            ' The array is a field, so with no match the previous call's result, or Nothing, comes
-            ' back.
+            ' With no match, Nothing comes back.
             Return mGetFieldsArray
         End Get
         Set(ByVal Value As Object)
@@ -598,10 +597,11 @@ Public Class XmlDao
 #End Region
 
     Public Sub UpdateRecord()
+        Dim xmlTextWritter As System.Xml.XmlTextWriter = Nothing
         Try
             ' Rewrites the whole file at XmlPath, indented UTF-8. Encoding.UTF8 also writes a byte
             ' order mark.
-            Dim xmlTextWritter As New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
+            xmlTextWritter = New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
             xmlTextWritter.Formatting = System.Xml.Formatting.Indented
 
             mDoc.Save(xmlTextWritter)
@@ -612,6 +612,8 @@ Public Class XmlDao
         Catch ex As Exception
             Dim eMy As New ExceptionCus.MyException(Nothing, ex)
         Finally
+            ' A failed save still releases the file.
+            If xmlTextWritter IsNot Nothing Then xmlTextWritter.Close()
         End Try
     End Sub
 

@@ -38,6 +38,9 @@ Public Class XmlIni
 
     Public Function FindVal(ByVal pFindKey As String, ByVal pFindVal As String, ByVal pGetKey As String) As String
 
+        ' As in ReadXml, a document with no root reads as empty.
+        If mDoc.DocumentElement Is Nothing Then Return ""
+
         Dim mIenum As IEnumerator
         mIenum = mDoc.DocumentElement.GetEnumerator
 
