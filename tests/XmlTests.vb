@@ -175,6 +175,7 @@ Public Class XmlTests
         Assert.Equal("bee", back.Rows(1)("Name"))
         Assert.Equal(True, back.Rows(2)("Done"))
         Assert.Equal(0, back.Rows(3)("Id"))
+        Assert.Equal(False, back.Rows(3)("Done"))
     End Sub
 
     <Fact>
