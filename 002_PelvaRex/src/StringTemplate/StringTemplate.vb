@@ -29,7 +29,7 @@ Namespace StringTemplate
         Public dmy As Object
         Public TemlObjName() As String
         Public TemplateLines As String
-        Private _LooStart As String
+        Private _LoopStart As String
         Private _LoopEnd As String
         ''' <summary>
         ''' SetAttribute sets this before each expansion and the SetAttribute_ helpers read it, so
@@ -129,7 +129,7 @@ Namespace StringTemplate
 
                         Select Case FuncType
                             Case eFuncType.LineLoop
-                                _LooStart = "<$" & ReceiveObjName & ">"
+                                _LoopStart = "<$" & ReceiveObjName & ">"
                                 _LoopEnd = "</$" & ReceiveObjName & ">"
 
                                 '--------------------------------------
@@ -140,22 +140,22 @@ Namespace StringTemplate
                                     Exit Sub
                                 End If
                             Case eFuncType.CsvLoop
-                                _LooStart = "<$" & ReceiveObjName & ":csv>"
+                                _LoopStart = "<$" & ReceiveObjName & ":csv>"
                                 _LoopEnd = "</$" & ReceiveObjName & ":csv>"
                         End Select
 
                         '繰返開始文字列または繰返終了文字列のどちらかがテンプレート内に1以上存在している場合は繰り返し処理を行なう。
 
-                        If (TemplateLines.IndexOf(_LooStart) > -1) Then
+                        If (TemplateLines.IndexOf(_LoopStart) > -1) Then
                             If (TemplateLines.IndexOf(_LoopEnd) = -1) Then
                                 Dim ErrMsg As String
-                                ErrMsg = String.Format("繰返開始文字列[{0}]に対応する繰返終了文字列が存在しません。", _LooStart)
+                                ErrMsg = String.Format("繰返開始文字列[{0}]に対応する繰返終了文字列が存在しません。", _LoopStart)
                                 Throw New MyException(ErrMsg)
                             End If
                         End If
 
                         If (TemplateLines.IndexOf(_LoopEnd) > -1) Then
-                            If (TemplateLines.IndexOf(_LooStart) = -1) Then
+                            If (TemplateLines.IndexOf(_LoopStart) = -1) Then
                                 Dim ErrMsg As String
                                 ErrMsg = String.Format("繰返終了文字列[{0}]に対応する繰返開始文字列が存在しません。", _LoopEnd)
                                 Throw New MyException(ErrMsg)
@@ -164,7 +164,7 @@ Namespace StringTemplate
 
                         ' Each pass swaps one block for '<%LoopVal%>'; the loop ends only when no
                         ' start tag is left.
-                        While (TemplateLines.IndexOf(_LooStart) <> -1)
+                        While (TemplateLines.IndexOf(_LoopStart) <> -1)
 
                             Dim LeftFindString As String = ""
                             Select Case FuncType
@@ -176,12 +176,12 @@ Namespace StringTemplate
                                     ' SetAttribute_AfterChange strip the break each item adds:
                                     ' body 'A' CRLF becomes 'A' CRLF marker CRLF, and ends up as
                                     ' 'A' CRLF.
-                                    _LoopTagInnerText = MyStr.GetWord_LeftFind(TemplateLines, _LooStart & vbCrLf, _LoopEnd & vbCrLf)
+                                    _LoopTagInnerText = MyStr.GetWord_LeftFind(TemplateLines, _LoopStart & vbCrLf, _LoopEnd & vbCrLf)
                                     LeftFindString = _LoopTagInnerText
                                     _LoopTagInnerText &= "</@@@loopend@@@>"
                                     ' Every block with identical text gets the same placeholder
                                     ' and so receives the same expansion.
-                                    TemplateLines = TemplateLines.Replace(_LooStart & vbCrLf & LeftFindString & _LoopEnd & vbCrLf, "<%LoopVal%>")
+                                    TemplateLines = TemplateLines.Replace(_LoopStart & vbCrLf & LeftFindString & _LoopEnd & vbCrLf, "<%LoopVal%>")
 
                                 Case eFuncType.CsvLoop
                                     ' This must run before the body is extracted. It appends
@@ -189,11 +189,11 @@ Namespace StringTemplate
                                     ' the end tag on lines that also hold '$if', and the marker
                                     ' stays behind the placeholder for SetAttribute_AfterChange.
                                     ' A csv start tag with no end tag on its line sets IsError.
-                                    TemplateLines = EditCsvLoopIfExist(TemplateLines, _LooStart, _LoopEnd, "\\csvend\\")
-                                    _LoopTagInnerText = MyStr.GetWord_LeftFind(TemplateLines, _LooStart, _LoopEnd)
+                                    TemplateLines = EditCsvLoopIfExist(TemplateLines, _LoopStart, _LoopEnd, "\\csvend\\")
+                                    _LoopTagInnerText = MyStr.GetWord_LeftFind(TemplateLines, _LoopStart, _LoopEnd)
                                     LeftFindString = _LoopTagInnerText
                                     _LoopTagInnerText &= "</@@@loopend@@@>"
-                                    TemplateLines = TemplateLines.Replace(_LooStart & LeftFindString & _LoopEnd, "<%LoopVal%>")
+                                    TemplateLines = TemplateLines.Replace(_LoopStart & LeftFindString & _LoopEnd, "<%LoopVal%>")
 
                             End Select
 
@@ -387,15 +387,15 @@ Namespace StringTemplate
                         ' Csv items are not passed through GetIfCondition here; their ifs stay in
                         ' the text and are evaluated in SetAttribute_AfterChange.
                         Case eFuncType.CsvLoop
-                            Dim Cking As Integer = RepLaceLines.LastIndexOf("$endif$")
+                            Dim LastEndIf As Integer = RepLaceLines.LastIndexOf("$endif$")
 
-                            If Cking > -1 Then
+                            If LastEndIf > -1 Then
                                 ' With an if in the body, every item gets a separator placed
                                 ' inside the last if branch, so it disappears when that branch is
                                 ' dropped. The surplus one after the last kept item is removed in
                                 ' SetAttribute_AfterChange by the '\\csvend\\' marker. Example:
                                 ' body '$if($t.ok$=1)$$t.n$$endif$' gives '$if(1=1)$A,$endif$'.
-                                RepLaceLines = RepLaceLines.Insert(Cking, Me.Separator)
+                                RepLaceLines = RepLaceLines.Insert(LastEndIf, Me.Separator)
                                 OutStr &= RepLaceLines
                             Else
                                 '最終行の場合は末尾にカンマセパレータをつけない
@@ -527,10 +527,10 @@ Namespace StringTemplate
                             RepLaceLines = GetIfCondition(RepLaceLines)
                             OutStr &= RepLaceLines & vbCrLf
                         Case eFuncType.CsvLoop
-                            Dim Cking As Integer = RepLaceLines.LastIndexOf("$endif$")
+                            Dim LastEndIf As Integer = RepLaceLines.LastIndexOf("$endif$")
 
-                            If Cking > -1 Then
-                                RepLaceLines = RepLaceLines.Insert(Cking, Me.Separator)
+                            If LastEndIf > -1 Then
+                                RepLaceLines = RepLaceLines.Insert(LastEndIf, Me.Separator)
                                 OutStr &= RepLaceLines
                             Else
                                 '最終行の場合は末尾にカンマセパレータをつけない
@@ -693,10 +693,10 @@ Namespace StringTemplate
                             RepLaceLines = GetIfCondition(RepLaceLines)
                             OutStr &= RepLaceLines & vbCrLf
                         Case eFuncType.CsvLoop
-                            Dim Cking As Integer = RepLaceLines.LastIndexOf("$endif$")
+                            Dim LastEndIf As Integer = RepLaceLines.LastIndexOf("$endif$")
 
-                            If Cking > -1 Then
-                                RepLaceLines = RepLaceLines.Insert(Cking, Me.Separator)
+                            If LastEndIf > -1 Then
+                                RepLaceLines = RepLaceLines.Insert(LastEndIf, Me.Separator)
                                 OutStr &= RepLaceLines
                             Else
                                 '最終行の場合は末尾にカンマセパレータをつけない
@@ -800,10 +800,10 @@ Namespace StringTemplate
                             RepLaceLines = GetIfCondition(RepLaceLines)
                             OutStr &= RepLaceLines & vbCrLf
                         Case eFuncType.CsvLoop
-                            Dim Cking As Integer = RepLaceLines.LastIndexOf("$endif$")
+                            Dim LastEndIf As Integer = RepLaceLines.LastIndexOf("$endif$")
 
-                            If Cking > -1 Then
-                                RepLaceLines = RepLaceLines.Insert(Cking, Me.Separator)
+                            If LastEndIf > -1 Then
+                                RepLaceLines = RepLaceLines.Insert(LastEndIf, Me.Separator)
                                 OutStr &= RepLaceLines
                             Else
                                 '最終行の場合は末尾にカンマセパレータをつけない
@@ -954,10 +954,10 @@ Namespace StringTemplate
                 For i As Integer = 0 To stra.Length - 1
 
                     Dim buf As String = stra(i)
-                    If buf.IndexOf(_LooStart) > -1 Then
+                    If buf.IndexOf(_LoopStart) > -1 Then
                         ' A tag line may hold only the tag plus surrounding whitespace, and is
                         ' trimmed: '  <$rows>  ' becomes '<$rows>'.
-                        If buf.Trim <> _LooStart Then
+                        If buf.Trim <> _LoopStart Then
                             Throw New MyException("行内に'<$変数名>'以外の文字列は記述できません。" & vbCrLf & buf.Trim())
                         Else
                             buf = buf.Trim()
@@ -1009,7 +1009,7 @@ Namespace StringTemplate
         ''' $if と $endif$ はペアで存在しなければならない
         ''' </remarks>
         '''-----------------------------------------------------------------------------------------------------------------------------------
-        Private Function CheckIfConditon(ByVal pLines As String) As Boolean
+        Private Function CheckIfCondition(ByVal pLines As String) As Boolean
 
             Try
 
@@ -1084,8 +1084,8 @@ Namespace StringTemplate
                 '-------------------------------------------------------
                 'INLINE ＩＦデータがないとき=>None で抜ける
                 '-------------------------------------------------------
-                Dim ChkResult As Boolean = CheckIfConditon(pLines)
-                ' A pairing error sets IsError in CheckIfConditon, and the text comes back
+                Dim ChkResult As Boolean = CheckIfCondition(pLines)
+                ' A pairing error sets IsError in CheckIfCondition, and the text comes back
                 ' unchanged.
                 If Not ChkResult Then Return pLines
                 If (pLines.IndexOf("$if") = -1 And pLines.IndexOf("$endif$") = -1) Then
@@ -1132,7 +1132,7 @@ Namespace StringTemplate
                     '---------------------------------------
                     ' $条件（値=比較値の判定処理）
                     '---------------------------------------
-                    Dim ChkResult2 As Boolean = CheckIfConditon(Lines)
+                    Dim ChkResult2 As Boolean = CheckIfCondition(Lines)
                     If Not ChkResult2 Then Return pLines
 
                     Dim GetPattern As String
