@@ -6,7 +6,7 @@ Public Class MyString
     ''' <summary>
     ''' How many items equal pValue; 0 for Nothing.
     ''' </summary>
-    Public Function FindArraiCount(ByVal pArray() As String, ByVal pValue As String) As Integer
+    Public Function FindArrayCount(ByVal pArray() As String, ByVal pValue As String) As Integer
         If pArray Is Nothing Then Return 0
         Return Array.FindAll(pArray, Function(item) item = pValue).Length
     End Function
@@ -27,7 +27,7 @@ Public Class MyString
     ''' The same from the right: the last pEndTag and the last pStartTag before it.
     ''' 'A,B,\\csvend\\' with ',' and '\\csvend\\', with tags, gives ',\\csvend\\'.
     ''' </summary>
-    Public Function GetWord_RigthFind(ByVal pText As String, ByVal pStartTag As String, ByVal pEndTag As String, Optional ByVal pWithTags As Boolean = False) As String
+    Public Function GetWord_RightFind(ByVal pText As String, ByVal pStartTag As String, ByVal pEndTag As String, Optional ByVal pWithTags As Boolean = False) As String
         Dim e As Integer = pText.LastIndexOf(pEndTag)
         If e = -1 Then Return ""
         Dim s As Integer = pText.Substring(0, e).LastIndexOf(pStartTag)

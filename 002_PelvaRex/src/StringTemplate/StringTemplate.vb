@@ -68,7 +68,7 @@ Namespace StringTemplate
                 '指定パラメータ名チェック
                 '--------------------------------------------
 
-                If MyStr.FindArraiCount(TemlObjName, ReceiveObjName) = 0 Then
+                If MyStr.FindArrayCount(TemlObjName, ReceiveObjName) = 0 Then
                     ' The name must be listed in TemlObjName; the exception is caught below and
                     ' only sets IsError.
                     Throw New MyException("指定されたオブジェクト名 '" & ReceiveObjName & "' が インスタンス名直後の（）内に存在しません。")
@@ -1431,7 +1431,7 @@ Namespace StringTemplate
 
                     ' The text from the last separator through the marker is removed, which drops
                     ' the separator left after the last kept item: 'A,B,\\csvend\\' becomes 'A,B'.
-                    LeftToEndFindStr = mystr.GetWord_RigthFind(stra(i), Separator, "\\csvend\\", True)
+                    LeftToEndFindStr = mystr.GetWord_RightFind(stra(i), Separator, "\\csvend\\", True)
                     If LeftToEndFindStr <> "" Then
                         stra(i) = stra(i).Replace(LeftToEndFindStr, "")
                     End If
