@@ -88,9 +88,7 @@ Namespace StringTemplate
                 '--------------------------------------------
 
                 If TypeOf ReceiveObj Is Hashtable Then
-                    Dim myHash As New Hashtable
-                    ' The new table is discarded; the caller's table is read directly.
-                    myHash = ReceiveObj
+                    Dim myHash As Hashtable = ReceiveObj
                     Dim eu As IEnumerator = myHash.Keys.GetEnumerator
                     While eu.MoveNext()
 
@@ -313,8 +311,7 @@ Namespace StringTemplate
                 '--------------------------------------------
                 If TypeOf ReceiveObj Is DataTable Then
 
-                    Dim dt As New DataTable
-                    dt = ReceiveObj
+                    Dim dt As DataTable = ReceiveObj
                     RowMaxIndex = dt.Rows.Count - 1
                     eu = dt.Rows.GetEnumerator
                 End If
@@ -324,8 +321,7 @@ Namespace StringTemplate
                 '--------------------------------------------
                 If TypeOf ReceiveObj Is DataView Then
 
-                    Dim dv As New DataView
-                    dv = ReceiveObj
+                    Dim dv As DataView = ReceiveObj
                     RowMaxIndex = dv.Count - 1
                     eu = dv.GetEnumerator
                 End If
@@ -456,7 +452,6 @@ Namespace StringTemplate
                 '件数が0件の場合は処理をしない
                 If pReceiveObj.Count = 0 Then Return ""
 
-                Dim MyStr As New MyString
                 Dim OutStr As String = ""
                 Dim RepLaceLines As String = ""
 
@@ -483,11 +478,10 @@ Namespace StringTemplate
                             'キー名.キーデータ の形式の'$keyName.KeyData$'を
                             'キー値で置き換えを行う
 
-                            Dim ht As New Hashtable
                             ' A Hashtable field fills three-part tokens: object 'l', field 'attrs'
                             ' and key 'k' give '$l.attrs.k$'. A field holding Nothing fails at
                             ' Keys and sets IsError.
-                            ht = o.GetType().InvokeMember _
+                            Dim ht As Hashtable = o.GetType().InvokeMember _
                                 (f.Name, BindingFlags.GetField, Nothing, _
                                 o, Nothing)
 
@@ -594,7 +588,6 @@ Namespace StringTemplate
             Try
                 IsError = False
 
-                Dim MyStr As New MyString
                 Dim OutStr As String = ""
                 Dim RepLaceLines As String = ""
 
@@ -625,11 +618,10 @@ Namespace StringTemplate
                         'Hashtable型プロパティの場合
                         If f.PropertyType.FullName = "System.Collections.Hashtable" Then
 
-                            Dim ht As New Hashtable
                             ' Uses the same three-part token form as fields,
                             ' '$name.Property.Key$'; a property returning Nothing sets IsError at
                             ' Keys.
-                            ht = obj.GetType().InvokeMember(f.Name, BindingFlags.GetProperty, Nothing, obj, Nothing)
+                            Dim ht As Hashtable = obj.GetType().InvokeMember(f.Name, BindingFlags.GetProperty, Nothing, obj, Nothing)
                             Dim eu3 As IEnumerator = ht.Keys.GetEnumerator
                             'ハッシュテーブルをブンまわし
                             While eu3.MoveNext()
@@ -765,7 +757,6 @@ Namespace StringTemplate
                     If pReceiveObj.length = 0 Then Return ""
                 End If
 
-                Dim MyStr As New MyString
                 Dim OutStr As String = ""
                 Dim RepLaceLines As String = ""
 
@@ -873,7 +864,6 @@ Namespace StringTemplate
                     f = ef.Current
                     ' Indexed properties such as Item would need arguments and are left out.
                     If f.GetIndexParameters().Length > 0 Then Continue While
-                    strval = ""
                     strval = reftype.InvokeMember _
                         (f.Name, BindingFlags.GetProperty, Nothing, pReceiveObj, Nothing)
                     If Not strval Is Nothing Then
@@ -895,7 +885,6 @@ Namespace StringTemplate
 
                 While ef.MoveNext
                     f2 = ef.Current
-                    strval2 = ""
                     strval2 = reftype.InvokeMember _
                         (f2.Name, BindingFlags.GetField, Nothing, pReceiveObj, Nothing)
                     If Not strval2 Is Nothing Then
@@ -1074,9 +1063,6 @@ Namespace StringTemplate
                 Dim mystr As New MyString
                 Dim Lines As String = pLines
 
-                Dim OutStr As String = ""
-                Dim stra() As String = Nothing
-
                 If pLines = "" Then
                     Return ""
                 End If
@@ -1091,8 +1077,6 @@ Namespace StringTemplate
                 If (pLines.IndexOf("$if") = -1 And pLines.IndexOf("$endif$") = -1) Then
                     Return pLines
                 End If
-
-                Dim EndFlag As Boolean = False
 
                 '------------------------------------------
                 '$条件アトリビュート$を行単位ごとに分割する。
@@ -1253,8 +1237,7 @@ Namespace StringTemplate
                 End If
 
                 ' The markers let SetAttribute_AfterChange remove a line that an if left empty.
-                Dim RetValue As Object = "<@@@if@@@>" & Lines & "</@@@if@@@>"
-                Return RetValue
+                Return "<@@@if@@@>" & Lines & "</@@@if@@@>"
 
             Catch ex As MyException
                 IsError = True
