@@ -1,9 +1,9 @@
 Namespace Xml
-''' <sammary>
+''' <summary>
 ''' Xml
 ''' ver    :1.0
 ''' create :2005/01/25
-''' </sammary>
+''' </summary>
 Public Class XmlDao
     Inherits XmlBase
 
@@ -13,7 +13,7 @@ Public Class XmlDao
     Private mstrFieldValue(100) As String ' フィールド値
 
     Private Element_Root As System.Xml.XmlElement   'ルート要素
-    Private Element_Talbe As System.Xml.XmlElement      'テーブル要素
+    Private Element_Table As System.Xml.XmlElement      'テーブル要素
     Private Element_Record As System.Xml.XmlElement     'レコード単位でのイメージ
     Private Element_Field As System.Xml.XmlElement     'フィールド要素
     Private Attribute As System.Xml.XmlAttribute
@@ -53,7 +53,7 @@ Public Class XmlDao
 
                 Dim XmlDec As System.Xml.XmlDeclaration
                 Dim XmlProcIns As System.Xml.XmlProcessingInstruction
-                Dim XmlProoText As String
+                Dim XmlProcInsText As String
 
                 mstrRootName = Value
                 'ルート要素
@@ -63,9 +63,9 @@ Public Class XmlDao
                 XmlDec = mDoc.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
 
                 ' For pPath_Xsl "view.xsl" this gives type='text/xsl' href='view.xsl'.
-                XmlProoText = "type='text/xsl' href='" & pPath_Xsl & "'"
+                XmlProcInsText = "type='text/xsl' href='" & pPath_Xsl & "'"
                 '処理命令の作成
-                XmlProcIns = mDoc.CreateProcessingInstruction("xml-stylesheet", XmlProoText)
+                XmlProcIns = mDoc.CreateProcessingInstruction("xml-stylesheet", XmlProcInsText)
                 ' Order matters here: the declaration must be the first node, then the stylesheet
                 ' instruction, then the root element.
                 If mDoc.HasChildNodes = False Then
@@ -125,7 +125,7 @@ Public Class XmlDao
 
                 ' This new element is kept only when the root has no child of that name. An
                 ' existing table replaces it in the search below.
-                Element_Talbe = mDoc.CreateElement(mstrTableName)
+                Element_Table = mDoc.CreateElement(mstrTableName)
 
                 Dim blnTableName As Boolean = False
                 Dim mXmlElement As System.Xml.XmlElement
@@ -137,7 +137,7 @@ Public Class XmlDao
                     If TypeOf (mIenum.Current) Is System.Xml.XmlElement Then
                         mXmlElement = mIenum.Current
                         If mXmlElement.Name = mstrTableName Then
-                            Element_Talbe = mXmlElement
+                            Element_Table = mXmlElement
                             blnTableName = True
                             Exit While
                         End If
@@ -147,7 +147,7 @@ Public Class XmlDao
                 If blnTableName = False Then
                     ' A missing table is appended as the last child of the root, so naming a table
                     ' creates it.
-                    mDoc(mstrRootName).AppendChild(Element_Talbe)
+                    mDoc(mstrRootName).AppendChild(Element_Table)
                 End If
 
             Catch ex As ExceptionCus.MyException
@@ -193,16 +193,16 @@ Public Class XmlDao
         ' Column names come from the first record only.
         With mDoc(mstrRootName)(mstrTableName).GetEnumerator
             If .MoveNext Then
-                Dim myColmn As System.Xml.XmlElement
+                Dim myColumn As System.Xml.XmlElement
                 Dim wRecordTemp As System.Xml.XmlElement = .Current
                 With wRecordTemp.GetEnumerator
                     While .MoveNext
                         ' Every child of that record must be an element, or this cast fails.
-                        myColmn = .Current
+                        myColumn = .Current
                         ' The array is sized exactly to the columns: three columns give three
                         ' slots.
                         ReDim Preserve mstrTableColumnsName(index)
-                        mstrTableColumnsName(index) = myColmn.Name
+                        mstrTableColumnsName(index) = myColumn.Name
                         index += 1
                     End While
                 End With
@@ -412,7 +412,7 @@ Public Class XmlDao
 
         ' Only a new record is appended to the table set through TableName; an edited one keeps
         ' its place.
-        If mintNewEdit = eNewEdit.eNew Then Element_Talbe.AppendChild(Element_Record)
+        If mintNewEdit = eNewEdit.eNew Then Element_Table.AppendChild(Element_Record)
     End Sub
 
 #End Region
@@ -597,23 +597,23 @@ Public Class XmlDao
 #End Region
 
     Public Sub UpdateRecord()
-        Dim xmlTextWritter As System.Xml.XmlTextWriter = Nothing
+        Dim xmlWriter As System.Xml.XmlTextWriter = Nothing
         Try
             ' Rewrites the whole file at XmlPath, indented UTF-8. Encoding.UTF8 also writes a byte
             ' order mark.
-            xmlTextWritter = New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
-            xmlTextWritter.Formatting = System.Xml.Formatting.Indented
+            xmlWriter = New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
+            xmlWriter.Formatting = System.Xml.Formatting.Indented
 
-            mDoc.Save(xmlTextWritter)
-            xmlTextWritter.Flush()
-            xmlTextWritter.Close()
-            xmlTextWritter = Nothing
+            mDoc.Save(xmlWriter)
+            xmlWriter.Flush()
+            xmlWriter.Close()
+            xmlWriter = Nothing
         Catch ex As ExceptionCus.MyException
         Catch ex As Exception
             Dim eMy As New ExceptionCus.MyException(Nothing, ex)
         Finally
             ' A failed save still releases the file.
-            If xmlTextWritter IsNot Nothing Then xmlTextWritter.Close()
+            If xmlWriter IsNot Nothing Then xmlWriter.Close()
         End Try
     End Sub
 

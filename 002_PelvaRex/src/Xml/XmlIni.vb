@@ -107,12 +107,12 @@ Public Class XmlIni
         End If
 
         ' Every call saves the whole file, indented UTF-8.
-        Dim xmlTextWritter As New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
-        xmlTextWritter.Formatting = System.Xml.Formatting.Indented
-        mDoc.Save(xmlTextWritter)
-        xmlTextWritter.Flush()
-        xmlTextWritter.Close()
-        xmlTextWritter = Nothing
+        Dim xmlWriter As New System.Xml.XmlTextWriter(XmlPath, System.Text.Encoding.UTF8)
+        xmlWriter.Formatting = System.Xml.Formatting.Indented
+        mDoc.Save(xmlWriter)
+        xmlWriter.Flush()
+        xmlWriter.Close()
+        xmlWriter = Nothing
     End Sub
 End Class
 End Namespace
