@@ -82,7 +82,7 @@ Namespace Web
                 ' 必須 TargetファイルパスとFile指定
                 Dim target As String = pTargetUrl & pLocalFilePath.Substring(pLocalFilePath.LastIndexOf("\") + 1)
                 ' UploadData sends the file's bytes as they are, with no multipart envelope.
-                Dim sendData As Byte() = client.UploadData(target, "PUT", File.ReadAllBytes(pLocalFilePath))
+                client.UploadData(target, "PUT", File.ReadAllBytes(pLocalFilePath))
 
             Catch ex As Exception
                 Me.IsError = True
@@ -188,16 +188,14 @@ Namespace Web
 
 #Region "Httpファイルダウンロード処理"
         Public Sub HttpFileDownLoad(ByVal pTargetFileUrl As String, ByVal ClientFilePath As String)
-            Dim intSorceFile As Integer
+            Dim intSourceByte As Integer
             Dim fs As FileStream
             Dim responseStream As Stream
             Try
                 Me.IsError = False
-                'ダウンロードするファイルのURI
-                Dim uriString As String = pTargetFileUrl
                 'WebRequestの作成
                 Dim myBrowserRequest As HttpWebRequest = _
-                        WebRequest.Create(uriString)
+                        WebRequest.Create(pTargetFileUrl)
                 'サーバーからの応答を受信するためのWebResponseを取得
                 Dim myBrowserResponse As HttpWebResponse = _
                     myBrowserRequest.GetResponse()
@@ -210,11 +208,11 @@ Namespace Web
                 ' ReadByte returns 0–255, or -1 at end of stream, so Convert.ToByte never receives
                 ' an out-of-range value.
                 Do While 1
-                    intSorceFile = responseStream.ReadByte()
-                    If intSorceFile = -1 Then
+                    intSourceByte = responseStream.ReadByte()
+                    If intSourceByte = -1 Then
                         Exit Do
                     End If
-                    fs.WriteByte(Convert.ToByte(intSorceFile))
+                    fs.WriteByte(Convert.ToByte(intSourceByte))
                 Loop
                 fs.Close()
                 responseStream.Close()
@@ -236,16 +234,14 @@ Namespace Web
         ''' returns for the chosen file.
         ''' </summary>
         Public Sub HttpFileDownLoad(ByVal pTargetFileUrl As String, ByVal pdlg As SaveFileDialog)
-            Dim intSorceFile As Integer
+            Dim intSourceByte As Integer
             Dim fs As Stream
             Dim responseStream As Stream
             Try
                 Me.IsError = False
-                'ダウンロードするファイルのURI
-                Dim uriString As String = pTargetFileUrl
                 'WebRequestの作成
                 Dim myBrowserRequest As HttpWebRequest = _
-                        WebRequest.Create(uriString)
+                        WebRequest.Create(pTargetFileUrl)
                 'サーバーからの応答を受信するためのWebResponseを取得
                 Dim myBrowserResponse As HttpWebResponse = _
                                     myBrowserRequest.GetResponse()
@@ -255,11 +251,11 @@ Namespace Web
                 fs = pdlg.OpenFile
 
                 Do While 1
-                    intSorceFile = responseStream.ReadByte()
-                    If intSorceFile = -1 Then
+                    intSourceByte = responseStream.ReadByte()
+                    If intSourceByte = -1 Then
                         Exit Do
                     End If
-                    fs.WriteByte(Convert.ToByte(intSorceFile))
+                    fs.WriteByte(Convert.ToByte(intSourceByte))
                 Loop
                 fs.Close()
                 responseStream.Close()
@@ -283,11 +279,8 @@ Namespace Web
             Dim resp As WebResponse = Nothing
             Try
                 Me.IsError = False
-                ' POST するデータ
-                Dim postData As String = pPostMsg
-
                 ' Shift JIS でエンコードする
-                Dim sendBytes As Byte() = System.Text.Encoding.Default.GetBytes(postData)
+                Dim sendBytes As Byte() = System.Text.Encoding.Default.GetBytes(pPostMsg)
 
                 Dim sr As StreamReader
 
