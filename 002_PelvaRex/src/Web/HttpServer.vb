@@ -55,7 +55,7 @@ Namespace Web
             runServer = True
             IsError = False
             ' Port is read when the listener thread starts, so set it before StartServer.
-            Port = 15019
+            Port = Constant.HTTPSRV_PORT
         End Sub
 
         ''' <summary>
