@@ -84,7 +84,6 @@ Public Class SetConfig
 
             'VocaSub.conf再読込み
             Dim Ser As New Serialize
-            _Conf = New Xsd.VocaSub
             _Conf = Ser.DeSerialize(Of Xsd.VocaSub)(".\VocaSub.conf", Nothing)
 
         Catch ex As Exception
@@ -143,7 +142,6 @@ Public Class SetConfig
 
         Try
             Dim UTF8n As New System.Text.UTF8Encoding()
-            Dim UTF8y As New System.Text.UTF8Encoding(True)
             ' Overwrites the file as UTF-8 without a byte order mark.
             Dim sw As New System.IO.StreamWriter(pXmlPath, False, UTF8n)
             xs.Serialize(sw, pObj)
