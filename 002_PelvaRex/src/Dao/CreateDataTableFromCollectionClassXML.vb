@@ -236,7 +236,7 @@ Namespace Dao
                             Dim val As Object = row.Item(dataCol.ColumnName)
 
                             'プロパティーの型を取得
-                            Dim typ As Object = RowObject.GetType.InvokeMember(dataCol.ColumnName, _
+                            Dim currentValue As Object = RowObject.GetType.InvokeMember(dataCol.ColumnName, _
                                                                             BindingFlags.GetProperty, _
                                                                             Nothing, _
                                                                             RowObject, _
@@ -245,7 +245,7 @@ Namespace Dao
                             ' The current value on the row template is read only for its runtime
                             ' type. Nothing leaves no type to convert to, so the routine stops
                             ' after the collection has already been cleared and without saving.
-                            If typ Is Nothing Then
+                            If currentValue Is Nothing Then
                                 MsgBox(dataCol.ColumnName & "プロパティーの初期値がコンストラクタで設定されていません。処理を中止します。", MsgBoxStyle.Critical)
                                 Return
                             End If
@@ -255,10 +255,10 @@ Namespace Dao
                             ' example, "12" becomes 12 for an Integer property, so each cell must
                             ' be valid text for its type. An empty or DBNull cell gives a value type
                             ' its default, such as 0 or False.
-                            If val.ToString = "" AndAlso typ.GetType.IsValueType Then
-                                val = Activator.CreateInstance(typ.GetType)
+                            If val.ToString = "" AndAlso currentValue.GetType.IsValueType Then
+                                val = Activator.CreateInstance(currentValue.GetType)
                             Else
-                                val = System.ComponentModel.TypeDescriptor.GetConverter(typ).ConvertFrom(val.ToString)
+                                val = System.ComponentModel.TypeDescriptor.GetConverter(currentValue).ConvertFrom(val.ToString)
                             End If
 
                             RowObject.GetType.InvokeMember( _
